@@ -15,6 +15,7 @@ Public Class lanreTec
     End Sub
 
     Private Sub UpdateDisplay()
+        Me.Invalidate()
     End Sub
     ' Exposed Member Properties
     Property NotEnableImageIndex() As Integer

@@ -27,8 +27,7 @@ Public Class elveDor
 
 #Region " Private Methods "
     Private Sub UpdateDisplay()
-
-
+        Invalidate()
     End Sub
 #End Region
 #Region " Public Properties "
