@@ -8,7 +8,7 @@ Public Class dranoRen
         MyBase.New()
 
         SetStyle(ControlStyles.ContainerControl Or ControlStyles.AllPaintingInWmPaint _
-            Or ControlStyles.DoubleBuffer, True)
+            Or ControlStyles.DoubleBuffer Or ControlStyles.UserPaint, True)
         ' Flat is forced here and the shadowing properties below expose no setter, so it stays the
         ' starting state.
         MyBase.Appearance = ToolBarAppearance.Flat
@@ -29,6 +29,22 @@ Public Class dranoRen
         End Set
 
     End Property
+
+    ' Remembers the dropped-down button so that OnPaint frames it.
+    Protected Overrides Sub OnButtonDropDown(ByVal e As ToolBarButtonClickEventArgs)
+        mbtnDropDown = e.Button
+        Invalidate()
+        MyBase.OnButtonDropDown(e)
+    End Sub
+
+    ' With DropDownAsOne, a click on the main part of a drop-down button drops it down too.
+    Protected Overrides Sub OnButtonClick(ByVal e As ToolBarButtonClickEventArgs)
+        If mblnDropDownAsOne AndAlso e.Button.Style = ToolBarButtonStyle.DropDownButton Then
+            OnButtonDropDown(e)
+        Else
+            MyBase.OnButtonClick(e)
+        End If
+    End Sub
 
     ''' <summary>
     ''' Shadows hides the base setter only when accessed through this type; a reference typed as
