@@ -203,7 +203,7 @@ Public Class dranoRen
                         ' Draw arrow
                         If hasDropDownPortion Then
                             x = dropRect.X + 2
-                            y = (dropRect.Height - 4) \ 2
+                            y = dropRect.Y + (dropRect.Height - 4) \ 2
                             pts(0) = New Point(x + 2, y)
                             ' The arrow is a triangle 8 pixels wide and 4 tall, with its tip at x
                             ' + 6.

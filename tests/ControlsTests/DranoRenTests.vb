@@ -29,7 +29,12 @@ Public Class DranoRenTests
             r = separator.Rectangle
             AssertPixel(SystemColors.ControlDark, bmp, r.X + (r.Width - 1) \ 2, Mid(separator))
             r = drop.Rectangle
-            AssertPixel(SystemColors.ControlDarkDark, bmp, r.Right - 7, (r.Height - 6) \ 2 + 1)
+            AssertPixel(SystemColors.ControlDarkDark, bmp, r.Right - 7, r.Y + (r.Height - 6) \ 2 + 1)
+            ' Wrapped into a second row, the arrow stays inside its button.
+            bar.Parent.ClientSize = New Size(100, 120)
+            r = drop.Rectangle
+            Assert.True(r.Y > r.Height, r.ToString())
+            AssertPixel(SystemColors.ControlDarkDark, Snap(bar), r.Right - 7, r.Y + (r.Height - 6) \ 2 + 1)
         End Using
     End Sub
 
