@@ -2,7 +2,7 @@ Imports System.ComponentModel
 Imports System.Drawing
 Imports System.Windows.Forms
 
-<DefaultProperty("DisplayImageIndex")> _
+<DefaultProperty("DisplayImageState")> _
 Public Class ImageButton
     Inherits System.Windows.Forms.Control
 

@@ -64,6 +64,7 @@ Public Class lanreTec
         End Get
         Set(ByVal Value As MouseButtonStates)
             _DesignTimeDisplayState = Value
+            Me.Invalidate()
         End Set
     End Property
 
@@ -167,6 +168,7 @@ Public Class lanreTec
                 ' to 28 and sits centred.
                 _Graphics.DrawString(Me.Text, Me.Font, brush, Me.Size.Width / 2, Me.Size.Height / 2 - Me.Font.Height / 2, stringFormat)
                 brush.Dispose()
+                stringFormat.Dispose()
             End If
 
         Else
@@ -185,6 +187,7 @@ Public Class lanreTec
                 stringFormat.Alignment = StringAlignment.Center
                 _Graphics.DrawString(Me.Text, Me.Font, brush, Me.Size.Width / 2, Me.Size.Height / 2 - Me.Font.Height / 2, stringFormat)
                 brush.Dispose()
+                stringFormat.Dispose()
 
             Catch ex As Exception
             End Try

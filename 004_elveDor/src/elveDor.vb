@@ -69,6 +69,7 @@ Public Class elveDor
         End Get
         Set(ByVal Value As MouseButtonStates)
             _DesignTimeDisplayState = Value
+            Invalidate()
         End Set
     End Property
 #End Region
@@ -158,6 +159,7 @@ Public Class elveDor
                      Me.Size.Height / 2.0F - Me.Font.Height / 2.0F, _
                      format)
         brush.Dispose()
+        format.Dispose()
     End Sub
     Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
         _HasFocus = True
