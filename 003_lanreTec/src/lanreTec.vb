@@ -222,7 +222,7 @@ Public Class lanreTec
     End Property
 
 
-    Private Sub elveDor_EnabledChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.EnabledChanged
+    Private Sub lanreTec_EnabledChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.EnabledChanged
 
     End Sub
     Public Enum MouseButtonStates
