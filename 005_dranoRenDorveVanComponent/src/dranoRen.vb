@@ -133,7 +133,6 @@ Public Class dranoRen
                         Dim pts(2) As Point
                         Dim dropRect As Rectangle
                         Dim textWidth As Integer
-                        Dim imageRect As Rectangle
                         Dim textSize As SizeF
 
                         ' Shrinking by one pixel top and bottom keeps the border and the drop-down
@@ -145,8 +144,7 @@ Public Class dranoRen
                         If hasDropDownPortion Then
                             ' The drop-down part is the rightmost 15 pixels, and only exists while
                             ' DropDownArrows is on.
-                            imageRect = New Rectangle(buttonRect.Right - 15, buttonRect.Y, 15, buttonRect.Height)
-                            dropRect = imageRect
+                            dropRect = New Rectangle(buttonRect.Right - 15, buttonRect.Y, 15, buttonRect.Height)
                         Else
                             dropRect = Rectangle.Empty
                         End If
