@@ -14,7 +14,7 @@ Public Class DranoRenTests
         Cursor.Position = Point.Empty
     End Sub
 
-    Private Function Mid(ByVal button As ToolBarButton) As Integer
+    Private Function MiddleY(ByVal button As ToolBarButton) As Integer
         Return button.Rectangle.Y + button.Rectangle.Height \ 2
     End Function
 
@@ -27,7 +27,7 @@ Public Class DranoRenTests
             AssertPixel(Color.Lime, bmp, r.X + r.Width \ 2, r.Y + 8)
             Assert.True(HasInk(bmp, New Rectangle(r.X, r.Y + 19, r.Width, r.Height - 19)))
             r = separator.Rectangle
-            AssertPixel(SystemColors.ControlDark, bmp, r.X + (r.Width - 1) \ 2, Mid(separator))
+            AssertPixel(SystemColors.ControlDark, bmp, r.X + (r.Width - 1) \ 2, MiddleY(separator))
             r = drop.Rectangle
             AssertPixel(SystemColors.ControlDarkDark, bmp, r.Right - 7, r.Y + (r.Height - 6) \ 2 + 1)
             ' Wrapped into a second row, the arrow stays inside its button.
@@ -42,11 +42,11 @@ Public Class DranoRenTests
     Public Sub HighlightsHotAndPushedButtonsAndGreysDisabledImages()
         Using ShowOn(bar)
             toggle.Pushed = True
-            Cursor.Position = bar.PointToScreen(New Point(push.Rectangle.X + 5, Mid(push)))
+            Cursor.Position = bar.PointToScreen(New Point(push.Rectangle.X + 5, MiddleY(push)))
             Dim bmp = Snap(bar)
-            AssertPixel(SystemColors.Highlight, bmp, push.Rectangle.X, Mid(push))
-            AssertPixel(SystemColors.Highlight, bmp, toggle.Rectangle.X, Mid(toggle))
-            AssertPixel(Color.White, bmp, drop.Rectangle.X, Mid(drop))
+            AssertPixel(SystemColors.Highlight, bmp, push.Rectangle.X, MiddleY(push))
+            AssertPixel(SystemColors.Highlight, bmp, toggle.Rectangle.X, MiddleY(toggle))
+            AssertPixel(Color.White, bmp, drop.Rectangle.X, MiddleY(drop))
             Dim r = disabled.Rectangle
             Dim grey = bmp.GetPixel(r.X + r.Width \ 2, r.Y + 8)
             Assert.True(grey.R = grey.G AndAlso grey.G = grey.B, grey.ToString())
@@ -62,7 +62,7 @@ Public Class DranoRenTests
         Using ShowOn(bar)
             Raise(bar, "OnButtonDropDown", New ToolBarButtonClickEventArgs(drop))
             Assert.Equal(1, drops)
-            AssertPixel(SystemColors.ControlDark, Snap(bar), drop.Rectangle.X, Mid(drop))
+            AssertPixel(SystemColors.ControlDark, Snap(bar), drop.Rectangle.X, MiddleY(drop))
             Raise(bar, "OnButtonClick", New ToolBarButtonClickEventArgs(drop))
             Assert.Equal(1, clicks)
             bar.DropDownAsOne = True
